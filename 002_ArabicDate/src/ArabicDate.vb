@@ -184,9 +184,9 @@ Public Class ArabicDate
             strMyText = Value
 
             If MyText <> "" Then
-                txtYear.Text = MyText.ToString().Substring(0, 4)
-                txtManth.Text = MyText.ToString().Substring(5, 2)
-                txtDay.Text = MyText.ToString().Substring(8, 2)
+                txtYear.Text = Value.Substring(0, 4)
+                txtManth.Text = Value.Substring(5, 2)
+                txtDay.Text = Value.Substring(8, 2)
             End If
         End Set
     End Property
