@@ -100,19 +100,25 @@ namespace Encryption
 					return rdlen;
 				}
 
-				while (true)
+				try
 				{
-					len = encStream.Read (bin, 0, 1000);
-					fout.Write (bin, 0, len);
-					rdlen += len;
-					if (len < 1000)
+					while (true)
 					{
-						break;
+						len = encStream.Read (bin, 0, 1000);
+						fout.Write (bin, 0, len);
+						rdlen += len;
+						if (len < 1000)
+						{
+							break;
+						}
 					}
+					encStream.Close ();
 				}
-				encStream.Close ();
-				fout.Close ();
-				fin.Close ();
+				finally
+				{
+					fout.Close ();
+					fin.Close ();
+				}
 				return rdlen;
 			}
 
@@ -129,11 +135,17 @@ namespace Encryption
 
 				//DES algorithm
 				DESCryptoServiceProvider des = new DESCryptoServiceProvider ();
-				ICryptoTransform desencrypt = des.CreateEncryptor (key, iv);
-				CryptoStream cryptostreamEncr = new CryptoStream (fout, desencrypt, CryptoStreamMode.Write);
-				cryptostreamEncr.Write (strbytes, 0 , strbytes.Length);
-				cryptostreamEncr.Close ();
-				fout.Close ();
+				try
+				{
+					ICryptoTransform desencrypt = des.CreateEncryptor (key, iv);
+					CryptoStream cryptostreamEncr = new CryptoStream (fout, desencrypt, CryptoStreamMode.Write);
+					cryptostreamEncr.Write (strbytes, 0 , strbytes.Length);
+					cryptostreamEncr.Close ();
+				}
+				finally
+				{
+					fout.Close ();
+				}
 			}
 
 			public string Decrypt (FileStream fsread)

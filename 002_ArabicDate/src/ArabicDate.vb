@@ -379,9 +379,8 @@ Public Class ArabicDate
         txtDay_Validated(sender, e)
     End Sub
     ''' <summary>
-    ''' Pads to two digits first, then caps. For Gregorian dates with month and year both zero, the
-    ''' cap is 31. Otherwise DaysInMonth sets the cap, so with month 02 and year 2021 a day of 30
-    ''' becomes 28.
+    ''' Pads to two digits first, then caps. For Gregorian dates with month zero, the cap is 31.
+    ''' Otherwise DaysInMonth sets the cap, so with month 02 and year 2021 a day of 30 becomes 28.
     ''' </summary>
     Private Sub txtDay_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDay.Validated
         If Required = True Then
@@ -395,7 +394,7 @@ Public Class ArabicDate
                     txtDay.Text = "01"
                 End If
             Else
-                If Val(txtManth.Text) = 0 And Val(txtYear.Text) = 0 Then
+                If Val(txtManth.Text) = 0 Then
                     If Val(txtDay.Text) > 31 Then txtDay.Text = 31
                 Else
                     Dim dys As Integer
@@ -422,7 +421,7 @@ Public Class ArabicDate
                     txtDay.Text = "00"
                 End If
             Else
-                If Val(txtManth.Text) = 0 And Val(txtYear.Text) = 0 Then
+                If Val(txtManth.Text) = 0 Then
                     If Val(txtDay.Text) > 31 Then txtDay.Text = 31
                 Else
                     Dim dys As Integer
@@ -514,8 +513,8 @@ Public Class ArabicDate
             PanelDate.BackColor = Color.White
             txtDay.Enabled = True
             txtDay.BackColor = Color.White
-            Lab2.Enabled = True
-            Lab2.BackColor = Color.White
+            Lab1.Enabled = True
+            Lab1.BackColor = Color.White
             txtManth.Enabled = True
             txtManth.BackColor = Color.White
             Lab2.Enabled = True
@@ -528,8 +527,8 @@ Public Class ArabicDate
             PanelDate.BackColor = SystemColors.Control
             txtDay.Enabled = False
             txtDay.BackColor = SystemColors.Control
-            Lab2.Enabled = False
-            Lab2.BackColor = SystemColors.Control
+            Lab1.Enabled = False
+            Lab1.BackColor = SystemColors.Control
             txtManth.Enabled = False
             txtManth.BackColor = SystemColors.Control
             Lab2.Enabled = False
@@ -540,8 +539,8 @@ Public Class ArabicDate
     End Sub
 
     ''' <summary>
-    ''' Gregorian month lengths. February gets 29 whenever the year is divisible by 4. A month
-    ''' outside 1-12 matches no case and returns 0.
+    ''' Gregorian month lengths. February gets 29 when the year is divisible by 4, except centuries
+    ''' not divisible by 400. A month outside 1-12 matches no case and returns 0.
     ''' </summary>
     Private Function DaysInMonth(ByVal Month As Integer, ByVal Year As Integer) As Integer
         Dim intDays As Integer
@@ -551,7 +550,7 @@ Public Class ArabicDate
             Case 4, 6, 9, 11
                 intDays = 30
             Case 2 'February always has the leap-year possibility
-                If Year Mod 4 = 0 Then
+                If Year Mod 4 = 0 And (Year Mod 100 <> 0 Or Year Mod 400 = 0) Then
                     intDays = 29
                 Else
                     intDays = 28
