@@ -42,12 +42,12 @@ namespace Encryption
 				byte [] buffKey = ConvertStringToByteArray (desKey);
 				byte [] buffIV = ConvertStringToByteArray (desIV);
 
-				SymmetricAlgorithm des = SymmetricAlgorithm.Create ();
+				SymmetricAlgorithm algorithm = SymmetricAlgorithm.Create ();
 				CryptoStream encStream;
 				try
 				{
 					encStream = new CryptoStream (fout, 
-												  des.CreateEncryptor (buffKey, buffIV), 
+												  algorithm.CreateEncryptor (buffKey, buffIV), 
 												  CryptoStreamMode.Write);
 				}
 				catch
@@ -85,12 +85,12 @@ namespace Encryption
 				byte [] buffKey = ConvertStringToByteArray (desKey);
 				byte [] buffIV = ConvertStringToByteArray (desIV);
    
-				SymmetricAlgorithm des = SymmetricAlgorithm.Create ();
-				CryptoStream encStream;
+				SymmetricAlgorithm algorithm = SymmetricAlgorithm.Create ();
+				CryptoStream decStream;
 				try
 				{
-					encStream = new CryptoStream (fin, 
-												  des.CreateDecryptor (buffKey, buffIV), 
+					decStream = new CryptoStream (fin, 
+												  algorithm.CreateDecryptor (buffKey, buffIV), 
 												  CryptoStreamMode.Read);
 				}
 				catch
@@ -104,7 +104,7 @@ namespace Encryption
 				{
 					while (true)
 					{
-						len = encStream.Read (bin, 0, 1000);
+						len = decStream.Read (bin, 0, 1000);
 						fout.Write (bin, 0, len);
 						rdlen += len;
 						if (len < 1000)
@@ -112,7 +112,7 @@ namespace Encryption
 							break;
 						}
 					}
-					encStream.Close ();
+					decStream.Close ();
 				}
 				finally
 				{
