@@ -300,27 +300,27 @@ Public Class ArabicDate
     ''' EnterMoveNextControl is set.
     ''' </summary>
     Private Sub txtDay_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtDay.KeyPress
-        If e.KeyChar = ChrW(13) Then e.Handled = True
+        If e.KeyChar = ControlChars.Cr Then e.Handled = True
 
         FWriteNumberOnly(sender, e)
-        If mEnterMoveNextControl AndAlso e.KeyChar = Chr(13) Then txtManth.Focus()
+        If mEnterMoveNextControl AndAlso e.KeyChar = ControlChars.Cr Then txtManth.Focus()
 
 
     End Sub
 
     Private Sub txtManth_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtManth.KeyPress
-        If e.KeyChar = ChrW(13) Then e.Handled = True
+        If e.KeyChar = ControlChars.Cr Then e.Handled = True
         FWriteNumberOnly(sender, e)
-        If mEnterMoveNextControl AndAlso e.KeyChar = Chr(13) Then txtYear.Focus()
+        If mEnterMoveNextControl AndAlso e.KeyChar = ControlChars.Cr Then txtYear.Focus()
 
     End Sub
     Private Sub txtYear_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtYear.KeyPress
-        If e.KeyChar = ChrW(13) Then e.Handled = True
+        If e.KeyChar = ControlChars.Cr Then e.Handled = True
 
         FWriteNumberOnly(sender, e)
         ' Year is the last box, so Enter sends Tab to leave the control through the form's tab
         ' order.
-        If mEnterMoveNextControl AndAlso e.KeyChar = Chr(13) Then SendKeys.Send("{TAB}")
+        If mEnterMoveNextControl AndAlso e.KeyChar = ControlChars.Cr Then SendKeys.Send("{TAB}")
 
 
     End Sub
