@@ -258,13 +258,13 @@ Public Class ArabicDate
     ''' The layout assumes 96x20, and PanelDate fills the control. Extra width goes to the year box,
     ''' and all items are centred vertically. At 120x30 the year box is 52 wide and the tops are 7.
     ''' </summary>
-    Private Sub UserControl1_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
-        txtYear.Width = 28 + Val(Val(PanelDate.Width) - 96)
-        txtDay.Top = 2 + (Val(PanelDate.Height) - 20) / 2
-        txtManth.Top = 2 + (Val(PanelDate.Height) - 20) / 2
-        txtYear.Top = 2 + (Val(PanelDate.Height) - 20) / 2
-        Lab2.Top = 2 + (Val(PanelDate.Height) - 20) / 2
-        Lab1.Top = 2 + (Val(PanelDate.Height) - 20) / 2
+    Private Sub ArabicDate_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+        txtYear.Width = 28 + PanelDate.Width - 96
+        txtDay.Top = 2 + (PanelDate.Height - 20) / 2
+        txtManth.Top = 2 + (PanelDate.Height - 20) / 2
+        txtYear.Top = 2 + (PanelDate.Height - 20) / 2
+        Lab2.Top = 2 + (PanelDate.Height - 20) / 2
+        Lab1.Top = 2 + (PanelDate.Height - 20) / 2
     End Sub
 
     ''' <summary>
