@@ -217,9 +217,7 @@ Public Class ArabicDate
     ''' </summary>
     Public ReadOnly Property MyDate() As String
         Get
-            Dim strDate As String
-            strDate = txtYear.Text & "/" & txtManth.Text & "/" & txtDay.Text
-            MyDate = strDate
+            MyDate = txtYear.Text & "/" & txtManth.Text & "/" & txtDay.Text
         End Get
     End Property
     ''' <summary>
