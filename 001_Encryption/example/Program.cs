@@ -2,7 +2,7 @@ using System;
 using System.IO;
 using Encryption;
 
-// The start of 001_Encryption: one command for each job of FileCryptoContainer.FileEncrypt.
+// The example for 001_Encryption: one command for each call of FileCryptoContainer.FileEncrypt.
 static class Program
 {
 	static int Main (string [] args)

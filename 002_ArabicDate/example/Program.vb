@@ -1,4 +1,4 @@
-' The start of 002_ArabicDate: one ArabicDate control, the control after it in the tab order,
+' The example for 002_ArabicDate: one ArabicDate control, the control after it in the tab order,
 ' and a button that shows MyDate in a label.
 Module Program
     Sub Main()
